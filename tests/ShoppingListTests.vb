@@ -187,10 +187,11 @@ Public Class ShoppingListTests
         WriteSaved("Milk", "")
         Run(Sub(main) main.mnuAdd.PerformClick(),
             Sub(main)
-                AddDialog().txtNew.Text = "   "
-                AddDialog().btnAdd.PerformClick()
-                AddDialog().txtNew.Text = "milk"
-                AddDialog().btnAdd.PerformClick()
+                Dim dialog As frmAdd = AddDialog()
+                dialog.txtNew.Text = "   "
+                dialog.btnAdd.PerformClick()
+                dialog.txtNew.Text = "milk"
+                dialog.btnAdd.PerformClick()
             End Sub,
             Answer("OK"),
             Sub(main)
@@ -202,8 +203,9 @@ Public Class ShoppingListTests
         Dim full As frmShoppingList = Run(
             Sub(main) main.mnuAdd.PerformClick(),
             Sub(main)
-                AddDialog().txtNew.Text = "Tea"
-                AddDialog().btnAdd.PerformClick()
+                Dim dialog As frmAdd = AddDialog()
+                dialog.txtNew.Text = "Tea"
+                dialog.btnAdd.PerformClick()
             End Sub,
             Answer("OK"),
             Sub(main) AddDialog().Close())
