@@ -45,9 +45,11 @@ Partial Public Class frmShoppingList
     Public Sub LoadData()
         ' Read the xml into the dataset
         Dim ds As New DataSet("New DataSet")
+        Dim fs As FileStream = Nothing
+        Dim xs As XmlTextReader = Nothing
         Try
-            Dim fs As New FileStream(AppPath() & GLOBALS.xmlFilename, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
-            Dim xs As New XmlTextReader(fs)
+            fs = New FileStream(AppPath() & GLOBALS.xmlFilename, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+            xs = New XmlTextReader(fs)
             ' External references in the file are not resolved while reading.
             xs.XmlResolver = Nothing
             ds.ReadXml(xs)
@@ -85,14 +87,14 @@ Partial Public Class frmShoppingList
             Next
             CurrentTable = Nothing
 
-            ' Close the FileStream, TextReader and DataSet
+        Catch ex As Exception
+        Finally
+            ' Close the FileStream, TextReader and DataSet, also when reading failed
             ds = Nothing
-            xs.Close()
-            fs.Close()
+            If xs IsNot Nothing Then xs.Close()
+            If fs IsNot Nothing Then fs.Close()
             xs = Nothing
             fs = Nothing
-
-        Catch ex As Exception
         End Try
     End Sub
 
@@ -102,8 +104,8 @@ Partial Public Class frmShoppingList
     Public Sub SaveData()
         ' The list view holds the live tick state, so it is copied into Required before writing.
         UpdateRequiredCollection()
-        ' With both collections empty, nothing is written and the previous file stays as it was.
-        If (Favourites.Count = 0 And Required.Count = 0) Then Exit Sub
+        ' With both collections empty and no file yet, nothing is written; an old file is emptied.
+        If (Favourites.Count = 0 And Required.Count = 0) And Not File.Exists(AppPath() & GLOBALS.xmlFilename) Then Exit Sub
 
         ' Create the dataset
         Dim ds As New DataSet("PD-Shopper")
