@@ -23,10 +23,10 @@ Public Class frmAdd
                 ' and lands in the Catch; the row is only added to the list once this succeeds.
                 MainForm.Favourites.Add(item, txtNew.Text, Nothing, Nothing)
                 item = Nothing
-                Dim i As New ListViewItem
-                i.Text = txtNew.Text
-                i.Checked = True
-                lvFavourites.Items.Add(i)
+                Dim lvItem As New ListViewItem
+                lvItem.Text = txtNew.Text
+                lvItem.Checked = True
+                lvFavourites.Items.Add(lvItem)
             Catch
                 MsgBox("Cannot Add Duplicate Items", 48, Nothing)
             End Try
@@ -38,31 +38,31 @@ Public Class frmAdd
 
     Private Sub frmAdd_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         MainForm.Hide()
-        For Each [each] As ShoppingItem In MainForm.Favourites
+        For Each Favourite As ShoppingItem In MainForm.Favourites
             Dim bFound As Boolean = False
             ' Favourites already on the shopping list are left out, so they cannot be ticked a
             ' second time.
             For Each req As ShoppingItem In MainForm.Required
-                If req.ItemName = [each].ItemName Then bFound = True
+                If req.ItemName = Favourite.ItemName Then bFound = True
             Next req
             If bFound = False Then
-                Dim i As New ListViewItem
-                i.Text = [each].ItemName
-                lvFavourites.Items.Add(i)
-                i = Nothing
+                Dim lvItem As New ListViewItem
+                lvItem.Text = Favourite.ItemName
+                lvFavourites.Items.Add(lvItem)
+                lvItem = Nothing
             End If
-        Next [each]
+        Next Favourite
     End Sub
 
     Private Sub frmAdd_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' Warn only once even when several ticked rows are duplicates; the remaining rows are
         ' still added.
         Dim bAlreadyWarned As Boolean = False
-        For Each [each] As ListViewItem In lvFavourites.Items
-            If [each].Checked = True Then
+        For Each lvItem As ListViewItem In lvFavourites.Items
+            If lvItem.Checked = True Then
                 Try
                     Dim item As New ShoppingItem
-                    item.ItemName = [each].Text
+                    item.ItemName = lvItem.Text
                     item.ItemChecked = False
                     MainForm.Required.Add(item, item.ItemName, Nothing, Nothing)
                 Catch
@@ -73,7 +73,7 @@ Public Class frmAdd
                 End Try
 
             End If
-        Next [each]
+        Next lvItem
         InputPanel1.Enabled = False
         MainForm.Show()
     End Sub 'frmAdd_Closing
