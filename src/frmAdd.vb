@@ -21,14 +21,14 @@ Public Class frmAdd
             Try
                 ' The name is also the collection key, so a name already in Favourites throws here
                 ' and lands in the Catch; the row is only added to the list once this succeeds.
-                MainForm.Favourites.Add(item, txtNew.Text, Nothing, Nothing)
+                MainForm.Favourites.Add(item, txtNew.Text)
                 item = Nothing
                 Dim lvItem As New ListViewItem
                 lvItem.Text = txtNew.Text
                 lvItem.Checked = True
                 lvFavourites.Items.Add(lvItem)
             Catch
-                MsgBox("Cannot Add Duplicate Items", 48, Nothing)
+                MsgBox("Cannot Add Duplicate Items", MsgBoxStyle.Exclamation)
             End Try
 
             txtNew.Text = ""
@@ -64,10 +64,10 @@ Public Class frmAdd
                     Dim item As New ShoppingItem
                     item.ItemName = lvItem.Text
                     item.ItemChecked = False
-                    MainForm.Required.Add(item, item.ItemName, Nothing, Nothing)
+                    MainForm.Required.Add(item, item.ItemName)
                 Catch
                     If Not bAlreadyWarned Then
-                        MsgBox("Cannot Add Duplicate Items", 48, Nothing)
+                        MsgBox("Cannot Add Duplicate Items", MsgBoxStyle.Exclamation)
                     End If
                     bAlreadyWarned = True
                 End Try
