@@ -48,7 +48,7 @@ Partial Public Class frmShoppingList
         Dim fs As FileStream = Nothing
         Dim xs As XmlTextReader = Nothing
         Try
-            fs = New FileStream(AppPath() & GLOBALS.xmlFilename, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+            fs = New FileStream(AppPath() & Globals.xmlFilename, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
             xs = New XmlTextReader(fs)
             ' External references in the file are not resolved while reading.
             xs.XmlResolver = Nothing
@@ -105,7 +105,7 @@ Partial Public Class frmShoppingList
         ' The list view holds the live tick state, so it is copied into Required before writing.
         UpdateRequiredCollection()
         ' With both collections empty and no file yet, nothing is written; an old file is emptied.
-        If (Favourites.Count = 0 And Required.Count = 0) And Not File.Exists(AppPath() & GLOBALS.xmlFilename) Then Exit Sub
+        If (Favourites.Count = 0 And Required.Count = 0) And Not File.Exists(AppPath() & Globals.xmlFilename) Then Exit Sub
 
         ' Create the dataset
         Dim ds As New DataSet("PD-Shopper")
@@ -135,11 +135,11 @@ Partial Public Class frmShoppingList
 
         Dim tblRequired As New DataTable("Required")
         Dim ShoppingItemColumn2 As DataColumn = New DataColumn("item")
-        Dim LifeColumn As DataColumn = New DataColumn("checked")
+        Dim CheckedColumn As DataColumn = New DataColumn("checked")
 
         ' Add our columns
         tblRequired.Columns.Add(ShoppingItemColumn2)
-        tblRequired.Columns.Add(LifeColumn)
+        tblRequired.Columns.Add(CheckedColumn)
         ' Add the table to the dataset 
         ds.Tables.Add(tblRequired)
         For Each Item In Required
@@ -154,7 +154,7 @@ Partial Public Class frmShoppingList
         ds.AcceptChanges()
 
         '  Open the file with write permissions
-        Dim fs As New FileStream(AppPath() & GLOBALS.xmlFilename, FileMode.Create, FileAccess.Write, FileShare.ReadWrite)
+        Dim fs As New FileStream(AppPath() & Globals.xmlFilename, FileMode.Create, FileAccess.Write, FileShare.ReadWrite)
         If fs Is Nothing Then
             MsgBox("Unable to open file for writing", MsgBoxStyle.Critical)
             Return
@@ -269,7 +269,7 @@ Partial Public Class frmShoppingList
     Private Sub mnuAbout_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAbout.Click
         Dim sMessage As String = "Personal Digital Shopper" & vbNewLine & "Version: 1.0" & vbNewLine
         sMessage += "Register at" & vbNewLine
-        sMessage += GLOBALS.WEBSITE
+        sMessage += Globals.WEBSITE
         MsgBox(sMessage, MsgBoxStyle.Information)
     End Sub
 End Class
